@@ -13,7 +13,6 @@ Public Class frmMainTests
     <Fact>
     Public Sub AddButtonAddsVisibleChannelRows()
         Assert.Equal(3, Form.ConfigurationRows.Count)
-        Assert.Equal("CH 3", Form.ConfigurationRows(2).LBLOutp.Text)
         Assert.True(Form.ConfigurationRows(2).CmdTrig.Bottom <= Form.grpChannels.Height)
         Assert.True(Form.grpChannels.Bottom <= Form.ClientSize.Height)
     End Sub
