@@ -201,6 +201,7 @@ Public Class clsConfigurationRowCollection
             .Items.Add("us")
             .Items.Add("ms")
             .Items.Add("s")
+            .SelectedIndex = 1
         End With
 
         With NewItem.Chk02
@@ -272,6 +273,13 @@ Public Class clsConfigurationRowCollection
             HostGroup.Controls.Remove(Me.Item(Me.Count - 1).Chk04)
             HostGroup.Controls.Remove(Me.Item(Me.Count - 1).CmdTrig)
             HostGroup.Controls.Remove(Me.Item(Me.Count - 1).TxtRating)
+
+            ' Removing a control does not free its window handle, so the row's controls are disposed too.
+            With Me.Item(Me.Count - 1)
+                For Each RowControl As Control In New Control() {.LBLOutp, .CmbMode, .CmbTrigger, .TxtIntensity, .TxtIntensity2, .TxtDelay, .CmbTDelay, .TxtPulse, .CmbTPulse, .TxtRetrig, .CmbRetrig, .Chk02, .Chk04, .CmdTrig, .TxtRating}
+                    RowControl.Dispose()
+                Next
+            End With
 
             ' This must stay after the control removals: each of them finds the row through
             ' Me.Count - 1, which points at the same last row only while it is still in the list.
