@@ -298,7 +298,7 @@ Public Class clsConfigurationRowCollection
     Private Sub cmbMode_SelectedIndexChangedHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
         ' Tag holds the 1-based channel number, so listeners receive 1 for the first row, not 0.
-        RaiseEvent cmbMode_SelectedIndexChanged(CInt(CStr(CType(sender, ComboBox).Tag)))
+        RaiseEvent cmbMode_SelectedIndexChanged(CInt(CType(sender, ComboBox).Tag))
 
     End Sub
 
@@ -309,7 +309,7 @@ Public Class clsConfigurationRowCollection
 
     Private Sub cmdTrig_ClickHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        RaiseEvent cmdTrig_Click(CInt(CStr(CType(sender, Button).Tag)))
+        RaiseEvent cmdTrig_Click(CInt(CType(sender, Button).Tag))
 
     End Sub
 End Class
