@@ -6,13 +6,13 @@
 Public Class clsConfigurationRowCollection
     Inherits CollectionBase
 
-    Private ReadOnly HostGroup As System.Windows.Forms.GroupBox
+    Private ReadOnly HostGroup As GroupBox
 
     Public Structure ConfigurationRow
         Public CmbMode As ComboBox
         Public LBLOutp As Label
         Public CmbTrigger As ComboBox
-        Public TxtIntensity As System.Windows.Forms.TextBox
+        Public TxtIntensity As TextBox
         Public TxtIntensity2 As TextBox
         Public TxtDelay As TextBox
         Public CmbTDelay As ComboBox
@@ -41,7 +41,7 @@ Public Class clsConfigurationRowCollection
     ''' Every control of every row is placed inside this group box, so it must be set before any row
     ''' is added.
     ''' </summary>
-    Public Sub New(ByVal host As System.Windows.Forms.GroupBox)
+    Public Sub New(ByVal host As GroupBox)
         HostGroup = host
     End Sub
 
