@@ -5,13 +5,13 @@ Module WinAPI
     ''' <summary>
     ''' Milliseconds since boot; as Integer it turns negative after about 24.8 days.
     ''' </summary>
-    Public Declare Function GetTickCount Lib "Kernel32" () As Integer
+    Public Declare Function GetTickCount Lib "kernel32" () As Integer
 
 #End Region
 
 #Region "Declare for .ini file"
 
-    Declare Function WritePrivateProfileStringKey Lib "Kernel32" Alias "WritePrivateProfileStringA" ( _
+    Declare Function WritePrivateProfileStringKey Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
         ByVal lpApplicationName As String, _
         ByVal lpKeyName As String, _
         ByVal lpString As String, _
@@ -21,7 +21,7 @@ Module WinAPI
     ''' <summary>
     ''' Key 0 passes NULL, deleting the whole section.
     ''' </summary>
-    Declare Function WritePrivateProfileStringNullKey Lib "Kernel32" Alias "WritePrivateProfileStringA" ( _
+    Declare Function WritePrivateProfileStringNullKey Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
         ByVal lpApplicationName As String, _
         ByVal lpKeyName As Int32, _
         ByVal lpString As String, _

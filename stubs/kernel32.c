@@ -1,7 +1,7 @@
 /*
  * Stand-in for Windows' kernel32, which can't be had off Windows. It gives Mono the three calls
  * that src/WinAPI.vb declares: GetTickCount, WritePrivateProfileStringA and
- * GetPrivateProfileStringA. Built as libkernel32.so and libKernel32.so, for both spellings.
+ * GetPrivateProfileStringA. Built as libkernel32.so.
  */
 #include <ctype.h>
 #include <stdint.h>
